@@ -188,9 +188,7 @@ Public Class FormMain
                 WebBrowser1.Navigate("http://qzone.qq.com/")
 
             Case "一键分享"
-                ' This always runs 21 rounds, with indices 0 to 20, whatever the list size. It
-                ' does not use LVSJ.Items.Count.
-                For i As Integer = 0 To 20
+                For i As Integer = 0 To LVSJ.Items.Count - 1
                     Timer3.Enabled = True
                     Timer3.Interval = cbtime.Text * 1000
                     Label5.Text = "当前店铺获取宝贝" & LVSJ.Items.Count & "个,正在发布" & i + 1 & "个宝贝"
