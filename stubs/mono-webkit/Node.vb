@@ -192,9 +192,8 @@ Namespace Mono.WebKit
         End Property
 
         Public Function GetAttribute(attribute As String) As String Implements IElement.GetAttribute
-            Dim value As String = ""
-            attrs.TryGetValue(attribute.ToLower(), value)
-            Return value
+            Dim value As String = Nothing
+            Return If(attrs.TryGetValue(attribute.ToLower(), value), value, "")
         End Function
 
         Public Sub SetAttribute(attribute As String, value As String) Implements IElement.SetAttribute

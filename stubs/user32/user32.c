@@ -30,6 +30,24 @@ static int has_title(Display *d, Window w, const char *title)
     return same;
 }
 
+/* The first viewable window at or below parent whose name is title, else 0. Top-level windows are
+ * the root's children, or a window manager's frames' children. */
+static Window find_named(Display *d, Window parent, const char *title)
+{
+    Window root, up, *children = NULL, found = 0;
+    unsigned int n = 0;
+    if (!XQueryTree(d, parent, &root, &up, &children, &n))
+        return 0;
+    for (unsigned int i = n; i-- > 0 && !found;) {
+        XWindowAttributes attributes;
+        if (XGetWindowAttributes(d, children[i], &attributes) && attributes.map_state == IsViewable)
+            found = has_title(d, children[i], title) ? children[i] : find_named(d, children[i], title);
+    }
+    if (children != NULL)
+        XFree(children);
+    return found;
+}
+
 /* The id of a viewable top-level window named title, else 0. The class is not looked at. */
 int FindWindowA(const char *class_name, const char *title)
 {
@@ -39,18 +57,7 @@ int FindWindowA(const char *class_name, const char *title)
     Display *d = XOpenDisplay(NULL);
     if (d == NULL)
         return 0;
-    Window root, parent, *children = NULL, found = 0;
-    unsigned int n = 0;
-    if (XQueryTree(d, DefaultRootWindow(d), &root, &parent, &children, &n)) {
-        for (unsigned int i = n; i-- > 0 && !found;) {
-            XWindowAttributes attributes;
-            if (XGetWindowAttributes(d, children[i], &attributes) &&
-                attributes.map_state == IsViewable && has_title(d, children[i], title))
-                found = children[i];
-        }
-        if (children != NULL)
-            XFree(children);
-    }
+    Window found = find_named(d, DefaultRootWindow(d), title);
     XCloseDisplay(d);
     return (int)found;
 }
