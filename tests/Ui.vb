@@ -18,14 +18,24 @@ Public Class StubSites
         Do Until Directory.Exists(Path.Combine(top, "stubs", "sites"))
             top = Path.GetDirectoryName(top.TrimEnd("/"c))
         Loop
-        Dim start As New ProcessStartInfo("mono", Path.Combine(top, "stubs/sites/bin/Debug/net48/sites.exe") & " " & New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port) With {
+        Dim port As Integer = New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port
+        Dim start As New ProcessStartInfo("mono", Path.Combine(top, "stubs/sites/bin/Debug/net48/sites.exe") & " " & port) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
         sites = Process.Start(start)
         AddHandler sites.OutputDataReceived, Sub(sender, e)
                                                  If e.Data IsNot Nothing Then SyncLock recorded : recorded.Add(e.Data) : End SyncLock
                                              End Sub
         sites.BeginOutputReadLine()
-        Thread.Sleep(1000)
+        Dim waited As Stopwatch = Stopwatch.StartNew()
+        Do
+            Try
+                Using probe As New Net.Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As Net.Sockets.SocketException When waited.ElapsedMilliseconds < 20000
+                Thread.Sleep(200)
+            End Try
+        Loop
     End Sub
 
     ''' <summary>The lines recorded since the last call, after a short wait for the last to arrive.</summary>

@@ -40,6 +40,7 @@ Module Sites
             Using client
                 Dim stream As NetworkStream = client.GetStream()
                 Dim request As String() = ReadLine(stream).Split(" "c)
+                If request.Length < 3 Then Return
                 Dim headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
                 Dim header As String = ReadLine(stream)
                 Do While header <> ""
