@@ -97,9 +97,9 @@ Namespace Mono.WebKit
             Dim fields As New List(Of String)
             For Each field As Node In form.Below("input")
                 Dim kind As String = field.GetAttribute("type").ToLower()
-                If Not field.attrs.ContainsKey("name") OrElse ({"submit", "button", "image", "reset"}.Contains(kind) AndAlso field IsNot Me) OrElse
-                   ({"checkbox", "radio"}.Contains(kind) AndAlso Not field.attrs.ContainsKey("checked")) Then Continue For
-                fields.Add(Uri.EscapeDataString(field.attrs("name")) & "=" & Uri.EscapeDataString(field.GetAttribute("value")))
+                If Not field.HasAttribute("name") OrElse ({"submit", "button", "image", "reset"}.Contains(kind) AndAlso field IsNot Me) OrElse
+                   ({"checkbox", "radio"}.Contains(kind) AndAlso Not field.HasAttribute("checked")) Then Continue For
+                fields.Add(Uri.EscapeDataString(field.GetAttribute("name")) & "=" & Uri.EscapeDataString(field.GetAttribute("value")))
             Next
             Dim query As String = String.Join("&", fields)
             Dim action As String = rootNode.Resolve(form.GetAttribute("action"))
