@@ -76,35 +76,36 @@ Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.ToString())
     End Sub
 
+    ''' <summary>Runs job while a timer on this thread calls tick every 200 ms, as a user watching the screen would.</summary>
+    Sub Watching(tick As Action(Of System.Windows.Forms.Timer), job As Action)
+        Using watch As New System.Windows.Forms.Timer With {.Interval = 200}
+            AddHandler watch.Tick, Sub() tick(watch)
+            watch.Start()
+            job()
+        End Using
+    End Sub
+
     ''' <summary>Runs job, closing each message box that stays open; gives the texts of those boxes.</summary>
     Function ClosingBoxes(job As Action) As List(Of String)
         Dim texts As New List(Of String)
-        Dim watch As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler watch.Tick, Sub()
-                                   For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                                       texts.Add(Field(box, "msgbox_text"))
-                                       box.Close()
-                                   Next
-                               End Sub
-        watch.Start()
-        job()
-        watch.Dispose()
+        Watching(Sub(watch)
+                     For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                         texts.Add(Field(box, "msgbox_text"))
+                         box.Close()
+                     Next
+                 End Sub, job)
         Return texts
     End Function
 
     ''' <summary>Runs job, answering the file dialog that it opens with path, as a user types it and presses the button.</summary>
     Sub Choosing(dialog As FileDialog, path As String, job As Action)
-        Dim watch As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler watch.Tick, Sub()
-                                   Dim button As Button = Field(dialog, "openSaveButton")
-                                   If button.FindForm() Is Nothing OrElse Not button.FindForm().Visible Then Return
-                                   watch.Stop()
-                                   DirectCast(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
-                                   button.PerformClick()
-                               End Sub
-        watch.Start()
-        job()
-        watch.Dispose()
+        Watching(Sub(watch)
+                     Dim button As Button = Field(dialog, "openSaveButton")
+                     If button.FindForm() Is Nothing OrElse Not button.FindForm().Visible Then Return
+                     watch.Stop()
+                     DirectCast(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
+                     button.PerformClick()
+                 End Sub, job)
     End Sub
 
     ''' <summary>A private field of owner, declared by its class or one it inherits from.</summary>
