@@ -630,6 +630,7 @@ Public Class FormMain
     End Sub
 
     Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        If LVSJ.Items.Count < 3 Then Exit Sub
         Me.WebBrowser1.Navigate(New Uri("http://www.mogujie.com/mshare?url=" & LVSJ.Items(2).SubItems(2).Text & "&content=淘疯享——" & LVSJ.Items(2).SubItems(1).Text & "&pic=" & LVSJ.Items(2).SubItems(4).Text & "&from=mogujie"))
         MsgBox("ok")
         Dim f As HtmlElement
@@ -1014,7 +1015,7 @@ Public Class FormMain
         Dim maxhit As String
         Dim NUM As String
         Dim NAME As String
-        Dim PRICE As Integer
+        Dim PRICE As String
         Timer3.Enabled = True
         Timer3.Interval = 5000
 
@@ -1051,9 +1052,8 @@ Public Class FormMain
                 '在dl 里,寻找 span标签，找出价格 span标签内含有 c-price 字符时，进行处理
                 For Each span As HtmlElement In ele.GetElementsByTagName("span")
                     If span.OuterHtml.Contains("c-price") Then
-                        ' PRICE is an Integer, so a price text such as "39.90" is stored rounded,
-                        ' as 40.
-                        PRICE = span.InnerText
+                        ' Only the number of the price text is kept, cents included: "￥39.90" → "39.90".
+                        PRICE = Regex.Match(span.InnerText, "[\d.]+").Value
                         LI.SubItems.Add(NAME)
                         LI.SubItems.Add(NUM)
                         LI.SubItems.Add(PRICE)
@@ -1106,7 +1106,7 @@ Public Class FormMain
         Sub New(column_to_sort As Integer)
             columnNum = column_to_sort
         End Sub
-        Private Function CompareInt(x As Integer, y As Integer) As Integer
+        Private Function CompareInt(x As Double, y As Double) As Integer
             If x > y Then
                 Return 1
             ElseIf x < y Then
@@ -1117,9 +1117,8 @@ Public Class FormMain
         End Function
 
         ''' <summary>
-        ''' Two cells compare as integers only when both parse as Int32, so "9" sorts before "10".
-        ''' Otherwise the comparison is by string. Prices such as "39.90" do not parse, so "100.00"
-        ''' sorts before "39.90".
+        ''' Two cells compare as numbers only when both parse as Double, so "9" sorts before "10"
+        ''' and "39.90" before "100.00". Otherwise the comparison is by string.
         ''' </summary>
         Public Function Compare(ByVal a As Object, ByVal b As Object) As Integer _
             Implements IComparer.Compare
@@ -1128,17 +1127,17 @@ Public Class FormMain
             Dim x As String = itemX.SubItems(columnNum).Text
             Dim y As String = itemY.SubItems(columnNum).Text
             If Me.bAscending Then
-                Dim intX As Integer, intY As Integer
-                If Int32.TryParse(x, intX) AndAlso
-                       Int32.TryParse(y, intY) Then
+                Dim intX As Double, intY As Double
+                If Double.TryParse(x, intX) AndAlso
+                       Double.TryParse(y, intY) Then
                     Return CompareInt(intX, intY)
                 Else
                     Return String.Compare(x, y)
                 End If
             Else
-                Dim intX As Integer, intY As Integer
-                If Int32.TryParse(x, intX) AndAlso
-                       Int32.TryParse(y, intY) Then
+                Dim intX As Double, intY As Double
+                If Double.TryParse(x, intX) AndAlso
+                       Double.TryParse(y, intY) Then
                     Return (-1 * CompareInt(intX, intY))
                 Else
                     Return (-1 * String.Compare(x, y))

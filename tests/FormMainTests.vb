@@ -45,13 +45,15 @@ Public Class FormMainTests
     <Fact>
     Public Sub AHeaderClickSortsByThatColumnDescendingThenAscending()
         WithMain(Sub(main)
-                     AddRow(main, "9", "b", "1", "1", "p")
-                     AddRow(main, "10", "a", "1", "1", "p")
-                     AddRow(main, "2", "c", "1", "1", "p")
+                     AddRow(main, "9", "b", "1", "39.90", "p")
+                     AddRow(main, "10", "a", "1", "100.00", "p")
+                     AddRow(main, "2", "c", "1", "5.50", "p")
                      Raise(main.LVSJ, "OnColumnClick", New ColumnClickEventArgs(1))
                      Assert.Equal({"c", "b", "a"}, main.LVSJ.Items.Cast(Of ListViewItem).Select(Function(row) row.SubItems(1).Text))
                      Raise(main.LVSJ, "OnColumnClick", New ColumnClickEventArgs(0))
                      Assert.Equal({"2", "9", "10"}, main.LVSJ.Items.Cast(Of ListViewItem).Select(Function(row) row.Text))
+                     Raise(main.LVSJ, "OnColumnClick", New ColumnClickEventArgs(3))
+                     Assert.Equal({"a", "b", "c"}, main.LVSJ.Items.Cast(Of ListViewItem).Select(Function(row) row.SubItems(1).Text))
                  End Sub)
     End Sub
 

@@ -60,7 +60,7 @@ Public Class WebJobTests
                      main.Button3.PerformClick()
                      Assert.InRange(took.ElapsedMilliseconds, 4000, 9000)
                      Assert.True(main.Enabled)
-                     Assert.Equal({"1|竹制筷子|20000000002|13|http://img.shopbeta.example/b2.jpg", "2|陶瓷茶杯|20000000001|25|http://img.shopbeta.example/b1.jpg"},
+                     Assert.Equal({"1|竹制筷子|20000000002|12.80|http://img.shopbeta.example/b2.jpg", "2|陶瓷茶杯|20000000001|25.00|http://img.shopbeta.example/b1.jpg"},
                                   main.LVSJ.Items.Cast(Of ListViewItem).Select(Function(row) String.Join("|", row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(cell) cell.Text))))
                  End Sub)
     End Sub
@@ -104,6 +104,15 @@ Public Class WebJobTests
             If withPicture Then Assert.Contains(row(4), line)
             If withTags Then Assert.Contains(vbTab & "tags=夏装", line)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub TheHiddenMogujieButtonSharesNothingWithFewerThanThreeRows()
+        WithMain(Sub(main)
+                     AddRow(main, Rows(0))
+                     Raise(main.Button2, "OnClick", EventArgs.Empty)
+                     Assert.Equal("http://shopalpha.example/", main.WebBrowser1.Url.ToString())
+                 End Sub)
     End Sub
 
     <Fact>
