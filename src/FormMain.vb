@@ -44,10 +44,11 @@ Public Class FormMain
         Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
 
         '将得到的数据放到put对象中
-        Dim put As New StreamReader(response.GetResponseStream)
+        Using put As New StreamReader(response.GetResponseStream)
 
-        Dim _html As String = put.ReadToEnd
-        Return (_html).Trim
+            Dim _html As String = put.ReadToEnd
+            Return (_html).Trim
+        End Using
     End Function
     ''' <summary>
     ''' The page is decoded as GB2312. Any failure returns "", so a caller cannot tell an error from
@@ -59,8 +60,9 @@ Public Class FormMain
 
             Dim TaskRequest As HttpWebRequest = DirectCast(HttpWebRequest.Create(URL), HttpWebRequest)
             Dim TaskResponse As HttpWebResponse = DirectCast(TaskRequest.GetResponse(), HttpWebResponse)
-            Dim put As New StreamReader(TaskResponse.GetResponseStream(), System.Text.Encoding.GetEncoding("GB2312"))
-            Return put.ReadToEnd
+            Using put As New StreamReader(TaskResponse.GetResponseStream(), System.Text.Encoding.GetEncoding("GB2312"))
+                Return put.ReadToEnd
+            End Using
         Catch ex As Exception
             Return ""
         End Try
@@ -88,7 +90,7 @@ Public Class FormMain
         Dim sResult As String = ""
         Dim pInBytes As Byte() = System.Text.Encoding.Default.GetBytes(sInput)
         For i As Integer = 0 To pInBytes.Length - 1
-            sResult += "%" & Hex(pInBytes(i))
+            sResult += "%" & Hex(pInBytes(i)).PadLeft(2, "0"c)
         Next
         Return sResult
     End Function
@@ -694,12 +696,12 @@ Public Class FormMain
         On Error Resume Next
         AddHandler DirectCast(sender, WebBrowser).Document.Window.Error, AddressOf Window_Error
         Me.WebBrowser1.ScriptErrorsSuppressed = True
-        sender.Document.parentWindow.execScript("window.alert=null;")
-        sender.Document.parentWindow.execScript("window.confirm=null;")
-        sender.Document.parentWindow.execScript("window.prompt=null;")
-        sender.Document.parentWindow.execScript("window.showModalDialog=null;")
-        sender.Document.parentWindow.execScript("window.showModalessDialog=null;")
-        sender.Document.parentWindow.execScript("window.open=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.alert=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.confirm=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.prompt=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.showModalDialog=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.showModalessDialog=null;")
+        sender.Document.DomDocument.parentWindow.execScript("window.open=null;")
 
     End Sub
 
