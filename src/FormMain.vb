@@ -34,8 +34,7 @@ Public Class FormMain
     ''' StreamReader is given no encoding here, so the body is read as UTF-8 unless a BOM says
     ''' otherwise. Errors are not caught and reach the caller.
     ''' </summary>
-    Public Function posthtml(ByVal _URL As String) As String
-        Dim URL As String = _URL
+    Public Function posthtml(ByVal URL As String) As String
         Dim uri As New Uri(URL)
         '获取网页源码
         Dim request As HttpWebRequest = CType(WebRequest.Create(uri), HttpWebRequest)
@@ -45,19 +44,15 @@ Public Class FormMain
 
         '将得到的数据放到put对象中
         Using put As New StreamReader(response.GetResponseStream)
-
-            Dim _html As String = put.ReadToEnd
-            Return (_html).Trim
+            Return put.ReadToEnd.Trim
         End Using
     End Function
     ''' <summary>
     ''' The page is decoded as GB2312. Any failure returns "", so a caller cannot tell an error from
     ''' an empty page.
     ''' </summary>
-    Public Function GetCode(ByVal _URL As String) As String
+    Public Function GetCode(ByVal URL As String) As String
         Try
-            Dim URL As String = _URL
-
             Dim TaskRequest As HttpWebRequest = DirectCast(HttpWebRequest.Create(URL), HttpWebRequest)
             Dim TaskResponse As HttpWebResponse = DirectCast(TaskRequest.GetResponse(), HttpWebResponse)
             Using put As New StreamReader(TaskResponse.GetResponseStream(), System.Text.Encoding.GetEncoding("GB2312"))
@@ -76,9 +71,7 @@ Public Class FormMain
     ''' </summary>
     Public Shared Function unixTime2time(ByRef UnixTimeStamp As Long) As DateTime
 
-        Dim a As DateTime = New DateTime(((UnixTimeStamp + 62135596800L) * 10000000L))
-        Dim b As DateTime = a
-        Return b.ToLocalTime
+        Return New DateTime((UnixTimeStamp + 62135596800L) * 10000000L).ToLocalTime
     End Function
    
 
