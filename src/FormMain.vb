@@ -1101,7 +1101,7 @@ Public Class FormMain
         Sub New(column_to_sort As Integer)
             columnNum = column_to_sort
         End Sub
-        Private Function CompareInt(x As Double, y As Double) As Integer
+        Private Function CompareNumbers(x As Double, y As Double) As Integer
             If x > y Then
                 Return 1
             ElseIf x < y Then
@@ -1122,18 +1122,18 @@ Public Class FormMain
             Dim x As String = itemX.SubItems(columnNum).Text
             Dim y As String = itemY.SubItems(columnNum).Text
             If Me.bAscending Then
-                Dim intX As Double, intY As Double
-                If Double.TryParse(x, intX) AndAlso
-                       Double.TryParse(y, intY) Then
-                    Return CompareInt(intX, intY)
+                Dim numX As Double, numY As Double
+                If Double.TryParse(x, numX) AndAlso
+                       Double.TryParse(y, numY) Then
+                    Return CompareNumbers(numX, numY)
                 Else
                     Return String.Compare(x, y)
                 End If
             Else
-                Dim intX As Double, intY As Double
-                If Double.TryParse(x, intX) AndAlso
-                       Double.TryParse(y, intY) Then
-                    Return (-1 * CompareInt(intX, intY))
+                Dim numX As Double, numY As Double
+                If Double.TryParse(x, numX) AndAlso
+                       Double.TryParse(y, numY) Then
+                    Return (-1 * CompareNumbers(numX, numY))
                 Else
                     Return (-1 * String.Compare(x, y))
                 End If
