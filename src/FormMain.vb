@@ -429,11 +429,11 @@ Public Class FormMain
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
-        Dim a As Integer
-        a = FindWindow(vbNullString, "Web 浏览器")
-        If a Then
+        Dim hwnd As Integer
+        hwnd = FindWindow(vbNullString, "Web 浏览器")
+        If hwnd Then
             ' 关闭IE
-            PostMessage(a, &H10, 0, 0)
+            PostMessage(hwnd, &H10, 0, 0)
         End If
 
     End Sub
@@ -672,10 +672,10 @@ Public Class FormMain
     ''' FindWindow returns 0 when no such window is open.
     ''' </summary>
     Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
-        Dim a As Integer
-        a = FindWindow(vbNullString, "淘疯享提醒您")
-        If a Then
-            PostMessage(a, &H10, 0, 0)
+        Dim hwnd As Integer
+        hwnd = FindWindow(vbNullString, "淘疯享提醒您")
+        If hwnd Then
+            PostMessage(hwnd, &H10, 0, 0)
         End If
     End Sub
 
@@ -864,8 +864,8 @@ Public Class FormMain
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim a As Long = 1428638700
-        MsgBox(unixTime2time(a))
+        Dim timeStamp As Long = 1428638700
+        MsgBox(unixTime2time(timeStamp))
 
     End Sub
 
