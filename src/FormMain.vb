@@ -593,16 +593,16 @@ Public Class FormMain
 
                 content = itemstr(i).Value
                 ' Each regex takes the first match inside one `dl class=` block. A missing match
-                ' yields "". URL receives the c-price text, so the price lands in column 3.
+                ' yields "". The c-price text lands in column 3.
                 Dim name As String = Regex.Match(content, "<img alt=""([\S\s]*?)"" src=").Groups(1).Value
-                Dim sales As String = Regex.Match(content, "<img alt=""([\S\s]*?)</dt>").Groups(1).Value
+                Dim imgTag As String = Regex.Match(content, "<img alt=""([\S\s]*?)</dt>").Groups(1).Value
                 Dim NUM As String = Regex.Match(content, "<a class=""item-name"" href=""([\S\s]*?)"" target=""_blank"">").Groups(1).Value
-                Dim URL As String = Regex.Match(content, "c-price"">([\S\s]*?)</span></div>").Groups(1).Value
-                Dim pic As String = Regex.Match(sales, "src=""([\S\s]*?).jpg_").Groups(1).Value
+                Dim price As String = Regex.Match(content, "c-price"">([\S\s]*?)</span></div>").Groups(1).Value
+                Dim pic As String = Regex.Match(imgTag, "src=""([\S\s]*?).jpg_").Groups(1).Value
 
                 list.SubItems.Add(name)
                 list.SubItems.Add("http:" & NUM)
-                list.SubItems.Add(URL)
+                list.SubItems.Add(price)
                 list.SubItems.Add("http:" & pic & ".jpg")
                 LVSJ.Items.Add(list)
 
@@ -1007,7 +1007,7 @@ Public Class FormMain
         On Error Resume Next
         Dim WebData As New System.Net.WebClient
         Dim DNSData As New System.Net.WebClient
-        Dim maxhit As String
+        Dim PIC As String
         Dim NUM As String
         Dim NAME As String
         Dim PRICE As String
@@ -1042,7 +1042,7 @@ Public Class FormMain
             '在dl 里,寻找 img 标签，并获取 宝贝名称 和 图片地址 
             For Each img As HtmlElement In ele.GetElementsByTagName("img")
                 NAME = img.GetAttribute("alt") '宝贝名称
-                maxhit = img.GetAttribute("src") '获取图片地址
+                PIC = img.GetAttribute("src") '获取图片地址
 
                 '在dl 里,寻找 span标签，找出价格 span标签内含有 c-price 字符时，进行处理
                 For Each span As HtmlElement In ele.GetElementsByTagName("span")
@@ -1054,7 +1054,7 @@ Public Class FormMain
                         LI.SubItems.Add(PRICE)
                         ' The thumbnail suffix is stripped to get the full picture:
                         ' "x.jpg_240x240.jpg" → "x.jpg".
-                        LI.SubItems.Add(Replace(maxhit, "_240x240.jpg", ""))
+                        LI.SubItems.Add(Replace(PIC, "_240x240.jpg", ""))
                         ' Subitems are added once per img × c-price span pair. A dl with one of
                         ' each gives one full row. A dl with neither still adds a row with only
                         ' its number.
