@@ -117,7 +117,7 @@ Public Class FormMain
                     ' closes the box by posting WM_CLOSE, which returns Cancel (2), so the loop
                     ' goes on. Only pressing OK (1) ends the run. Without this wait, the button
                     ' search below would run against the previous page.
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Dim h As HtmlElement
@@ -145,7 +145,7 @@ Public Class FormMain
                     Timer3.Interval = cbtime.Text * 1000
                     Label5.Text = "当前店铺获取宝贝" & LVSJ.Items.Count & "个,正在发布" & i + 1 & "个宝贝"
                     Me.WebBrowser1.Navigate("http://service.weibo.com/share/share.php?url=https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "&title=淘疯享——" & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "分享时间" & Now & "&appkey=YOUR_APP_KEY&pic=" & LVSJ.Items(i).SubItems(4).Text & "&searchPic=true")
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Dim f As HtmlElement
@@ -167,7 +167,7 @@ Public Class FormMain
                     Timer3.Interval = cbtime.Text * 1000
                     Label5.Text = "当前店铺获取宝贝" & LVSJ.Items.Count & "个,正在发布" & i + 1 & "个宝贝"
                     Me.WebBrowser1.Navigate("http://sns.qzone.qq.com/cgi-bin/qzshare/cgi_qzshare_onekey?url=http://qzone.qq.com/&title=淘疯享——" & Txttitle.Text & "&desc=淘疯享——" & LVSJ.Items(i).SubItems(1).Text & "https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "分享时间" & Now & "&summary=&site=&pics=" & LVSJ.Items(i).SubItems(4).Text)
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -188,7 +188,7 @@ Public Class FormMain
                     Timer3.Interval = cbtime.Text * 1000
                     Label5.Text = "当前店铺获取宝贝" & LVSJ.Items.Count & "个,正在发布" & i + 1 & "个宝贝"
                     Me.WebBrowser1.Navigate(New Uri("http://s.share.baidu.com/mshare?click=1&url=" & LVSJ.Items(i).SubItems(2).Text & "&uid=0&to=mshare&type=text&pic=" & LVSJ.Items(i).SubItems(4).Text & "&title=" & LVSJ.Items(i).SubItems(1).Text & "https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "RMB&key=&desc=" & LVSJ.Items(i).SubItems(1).Text & "https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "&comment=&relateUid=&searchPic=0&sign=on&l=19ihp1aq019ihp1bp819ihp1glr&linkid=i8bn7b43xhj&firstime="))
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -211,7 +211,7 @@ Public Class FormMain
                     Label5.Text = "当前店铺获取宝贝" & LVSJ.Items.Count & "个,正在发布" & i + 1 & "个宝贝"
                     Me.WebBrowser1.Navigate(New Uri("http://www.meilishuo.com/meilishuo_share?siteurl=" & Cburl.Text & "&content=淘疯享——" & LVSJ.Items(i).SubItems(1).Text & "https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "&picurl=" & LVSJ.Items(i).SubItems(4).Text))
 
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -235,7 +235,7 @@ Public Class FormMain
                     ' message box appears.
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -259,7 +259,7 @@ Public Class FormMain
                     Me.WebBrowser1.Navigate(New Uri("http://www.kaixin001.com/rest/records.php?url=" & LVSJ.Items(i).SubItems(2).Text & "&style=11&content=淘疯享——" & """" & "https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "元" & LVSJ.Items(i).SubItems(4).Text & "&stime=&sig="))
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -284,7 +284,7 @@ Public Class FormMain
                     Me.WebBrowser1.Navigate(New Uri("http://huaban.com/bookmarklet/?url=https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "&title=淘疯享——" & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "&media=" & LVSJ.Items(i).SubItems(4).Text))
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -310,7 +310,7 @@ Public Class FormMain
                     Me.WebBrowser1.Navigate(New Uri("http://www.diandian.com/share?lo=https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "&ti=淘疯享——" & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "&type=link"))
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -334,7 +334,7 @@ Public Class FormMain
                     Me.WebBrowser1.Navigate(New Uri("http://www.duitang.com/collect/?url=https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text & "&title=淘疯享——" & Cburl.Text & "&desc=" & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & "&img=" & LVSJ.Items(i).SubItems(4).Text))
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -359,7 +359,7 @@ Public Class FormMain
                     Me.WebBrowser1.Navigate(New Uri("http://widget.renren.com/dialog/share?resourceUrl=" & LVSJ.Items(i).SubItems(2).Text & "&srcUrl=" & LVSJ.Items(i).SubItems(2).Text & "&title=淘疯享——" & Txttitle.Text & "&description=" & LVSJ.Items(i).SubItems(1).Text & "￥" & LVSJ.Items(i).SubItems(3).Text & LVSJ.Items(i).SubItems(2).Text & "&pic=" & LVSJ.Items(i).SubItems(4).Text))
                     Thread.Sleep(1000)
                     Application.DoEvents()
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止疯享", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -385,7 +385,7 @@ Public Class FormMain
                     Timer3.Interval = cbtime.Text * 200
                     Label5.Text = "当前店铺共获取宝贝" & LVSJ.Items.Count & "个,正在收藏" & i + 1 & "个宝贝"
                     Me.WebBrowser1.Navigate("https://item.taobao.com/item.htm?id=" & LVSJ.Items(i).SubItems(2).Text)
-                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止收藏宝贝", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                    If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止收藏宝贝", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                         Exit For
                     End If
                     Timer3.Enabled = False
@@ -884,7 +884,7 @@ Public Class FormMain
                 ' "...id=12345678901" → "12345678901". This assumes the id is exactly 11 digits at
                 ' the end of the text.
                 WebBrowser1.Navigate(New Uri("http://favorite.taobao.com/popup/add_collection.htm?id=" & (Microsoft.VisualBasic.Right(LVSJ.Items(i).SubItems(2).Text, 11)) & "&itemtype=1&scjjc=1&_tb_token_=YOUR_TB_TOKEN"))
-                If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止收藏宝贝", MsgBoxStyle.OkCancel, "淘疯享提醒您") = 1 Then
+                If MsgBox(cbtime.Text & "秒后自动取消，点击确认则停止收藏宝贝", MsgBoxStyle.OkCancel, "淘疯享提醒您") = MsgBoxResult.Ok Then
                     Exit For
                 End If
                 Timer3.Enabled = False
